@@ -1,0 +1,2 @@
+<%@ Control Language="C#" AutoEventWireup="false" Inherits="UserControl_Footer" %>
+<div class="footer">Inventory</div>
