@@ -68,7 +68,6 @@ Namespace POSInventoryPOROModule
         Dim objCnn As MySqlConnection
         Dim staffID As Integer
         Dim inventoryID As Integer
-        Dim langID As Integer
 
         ' The requested materials (r) of the batches whose "DocumentBatchID-DocumentShopID" stands in the list @p0.
         Const SelectedBatches As String = " WHERE FIND_IN_SET(CONCAT(r.DocumentBatchID, '-', r.DocumentShopID), @p0)"
@@ -78,7 +77,6 @@ Namespace POSInventoryPOROModule
             Me.objCnn = objCnn
             Me.staffID = staffID
             Me.inventoryID = inventoryID
-            Me.langID = langID
         End Sub
 
         Public ReadOnly Property DocumentHasPreFinishFeature As Boolean
