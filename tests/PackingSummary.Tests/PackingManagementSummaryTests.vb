@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -24,6 +25,11 @@ Public Class PackingManagementSummaryTests
             position = found + text.Length
         Next
     End Sub
+
+    ' The URL of the window that the answer's script opens (JavaScriptStringEncode wrote its & as \u0026).
+    Shared Function OpenedUrl(html As String) As String
+        Return Regex.Unescape(Regex.Match(html, "window\.open\('([^']*)'").Groups(1).Value)
+    End Function
 
     <Fact>
     Sub OpenPage_ShowsTextsDefaultDatesAndPauseStatus()
@@ -112,6 +118,40 @@ Public Class PackingManagementSummaryTests
         Finally
             Sql("RENAME TABLE PrefinishRecipeAway TO PrefinishRecipe")
         End Try
+    End Sub
+
+    <Fact>
+    Sub Print_OpensAPrintablePageOfTheSummary()
+        Dim url As String = OpenedUrl(Summary("btnPrint", "1-1", "2-1"))
+        Assert.StartsWith("Report/CRReportSummaryPrepareDocumentFormMaterials.aspx?exAction=1&chk=1-1%2c2-1&", url)
+        AssertInOrder(GetText(url), "window.print()", "Code", "Material", "Amount", "Unit", "Group : Dry goods", "Dept : Rice", "M001", "Jasmine rice", "1,234.50", "Bag",
+                      "P002", "Dept : Flour", "M002", "Group : Fresh", "Dept : Meat", "M003", "P001", "4.00", "Box")
+    End Sub
+
+    <Fact>
+    Sub ExportToCSV_DownloadsTheSummaryRows()
+        Dim url As String = OpenedUrl(Summary("btnExportToCSV", "1-1", "2-1"))
+        Assert.StartsWith("Report/CRReportSummaryPrepareDocumentFormMaterials.aspx?exAction=2&chk=1-1%2c2-1&", url)
+        Dim response As Net.Http.HttpResponseMessage = Client.GetAsync(url).Result
+        Assert.Equal("text/csv", response.Content.Headers.ContentType.MediaType)
+        Assert.Equal("attachment", response.Content.Headers.ContentDisposition.DispositionType)
+        Assert.Equal({"""Code"",""Material"",""Amount"",""Unit""", """M001"",""Jasmine rice"",""1,234.50"",""Bag""", """P002"",""Fried rice kit"",""10.00"",""Set""",
+                      """M002"",""Wheat flour"",""3.00"",""Sack""", """M003"",""Pork"",""2.50"",""Kg""", """P001"",""Pork dumpling"",""4.00"",""Box"""},
+                     response.Content.ReadAsStringAsync().Result.Trim(ChrW(&HFEFF), ChrW(13), ChrW(10)).Split(vbCrLf))
+    End Sub
+
+    <Fact>
+    Sub PrintPrefinish_OpensAPrintablePageOfThePrefinishSummary()
+        Dim url As String = OpenedUrl(Summary("btnPrintSummaryByPrefinish", "1-1", "2-1"))
+        Assert.StartsWith("Report/CRReportSummaryPrepareDocumentFormMaterials.aspx?exAction=3&chk=1-1%2c2-1&", url)
+        AssertInOrder(GetText(url), "window.print()", "Raw materials by prefinish recipes", "M001", "1.50", "M002", "2.00", "M003", "4.00", "</table>")
+    End Sub
+
+    <Fact>
+    Sub PrintAndExport_OpenNothingWithoutACheckedBatch()
+        Dim html As String = Search()
+        Assert.DoesNotContain("window.open", PostBack(html, "btnPrint"))
+        Assert.DoesNotContain("window.open", PostBack(html, "btnExportToCSV"))
     End Sub
 
 End Class
