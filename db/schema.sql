@@ -21,8 +21,7 @@ CREATE TABLE IF NOT EXISTS Staffs (
 );
 
 CREATE TABLE IF NOT EXISTS Shops (
-  ShopID INT NOT NULL PRIMARY KEY,
-  ShopName VARCHAR(100) NOT NULL
+  ShopID INT NOT NULL PRIMARY KEY
 );
 
 -- the shops that a staff role may use

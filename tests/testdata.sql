@@ -6,7 +6,7 @@ TRUNCATE DocumentBatch; TRUNCATE BatchMaterial; TRUNCATE PrefinishRecipe;
 INSERT INTO ProgramSetting VALUES (1, 2, 1);
 INSERT INTO StaffRole VALUES (2, 1, 1, 1);
 INSERT INTO Staffs VALUES (2, 'Somchai', 'Jaidee', 2);
-INSERT INTO Shops VALUES (1, 'Head office'), (2, 'Branch');
+INSERT INTO Shops VALUES (1), (2);
 INSERT INTO StaffRoleShop VALUES (2, 1), (2, 2);
 
 INSERT INTO MaterialGroup VALUES (1, 'Dry goods'), (2, 'Fresh');

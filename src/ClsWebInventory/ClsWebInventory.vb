@@ -8,7 +8,6 @@ Namespace ClsWebInventory
 
     Public Class Shop_Data
         Public ShopID As Integer
-        Public ShopName As String
     End Class
 
     Public Class Staff_Data
@@ -41,8 +40,8 @@ Namespace ClsWebInventory
         ' Fills the list with the shops that the staff role may use; the first of them is the staff's current shop.
         Public Shared Sub InventoryDefault(ByVal objDB As CDBUtil, ByVal objCnn As MySqlConnection, ByVal staffRoleID As Integer, ByVal listShopCanAccess As List(Of Shop_Data), ByRef staffCurrentShop As String)
             listShopCanAccess.Clear()
-            For Each row As DataRow In objDB.List("SELECT s.ShopID, s.ShopName FROM Shops s INNER JOIN StaffRoleShop r ON r.ShopID = s.ShopID WHERE r.StaffRoleID = @p0 ORDER BY s.ShopID", objCnn, staffRoleID).Rows
-                listShopCanAccess.Add(New Shop_Data With {.ShopID = row("ShopID"), .ShopName = row("ShopName")})
+            For Each row As DataRow In objDB.List("SELECT s.ShopID FROM Shops s INNER JOIN StaffRoleShop r ON r.ShopID = s.ShopID WHERE r.StaffRoleID = @p0 ORDER BY s.ShopID", objCnn, staffRoleID).Rows
+                listShopCanAccess.Add(New Shop_Data With {.ShopID = row("ShopID")})
             Next
             If listShopCanAccess.Count > 0 Then
                 staffCurrentShop = listShopCanAccess(0).ShopID

@@ -3,7 +3,7 @@ Imports MySql.Data.MySqlClient
 Namespace POSMySQL.POSControl
 
     Public Class FormatClass
-        Public MaterialQtyFormat As String = "#,##0.00"
+        Public MaterialQtyFormat As String
     End Class
 
     Public Class UtilityFunction
