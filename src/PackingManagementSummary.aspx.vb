@@ -510,7 +510,7 @@ Partial Class Inventory_PackingManagementSummary
                     ShowDeliveryDate = objData(j11).BatchDeliveryDate.ToString("dd/MM/yyyy", InvC)
                 End If
                 sb.Append("<td style=""text-align:center;"">" & ShowDeliveryDate & "</td>")
-                sb.Append("<td>" & objData(j11).BatchNote & "</td>")
+                sb.Append("<td>" & HttpUtility.HtmlEncode(objData(j11).BatchNote) & "</td>")
                 sb.Append("<td></td>")
 
                 sb.Append("</tr>")

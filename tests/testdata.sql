@@ -19,7 +19,7 @@ INSERT INTO PrefinishRecipe VALUES (4, 2, 0.5), (4, 3, 0.25), (5, 1, 0.15), (5, 
 
 -- batches of type 3 in inventory 1, and others that a search must leave out
 INSERT INTO DocumentBatch VALUES
-  (1, 1, 3, 1, 'PK-001', CURDATE() - INTERVAL 3 DAY, CURDATE() + INTERVAL 1 DAY, 3, 'first', 2),
+  (1, 1, 3, 1, 'PK-001', CURDATE() - INTERVAL 3 DAY, CURDATE() + INTERVAL 1 DAY, 3, 'first <b>fragile</b>', 2),
   (2, 1, 3, 1, 'PK-002', CURDATE() - INTERVAL 2 DAY, NULL, 3, 'second', 2),
   (3, 1, 3, 1, 'PK-003', CURDATE() - INTERVAL 1 DAY, NULL, 4, 'approved', 2),
   (1, 2, 3, 1, 'PK-001B', CURDATE() - INTERVAL 1 DAY, NULL, 99, 'void', 2),

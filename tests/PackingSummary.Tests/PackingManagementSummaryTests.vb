@@ -72,6 +72,7 @@ Public Class PackingManagementSummaryTests
         For Each other As String In {"PK-003", "PK-001B", "OT-004", "IN-005", "OLD-006", "NEW-007"}
             Assert.DoesNotContain(other, html)
         Next
+        Assert.Contains("<td>first &lt;b&gt;fragile&lt;/b&gt;</td>", html)
     End Sub
 
     <Fact>
