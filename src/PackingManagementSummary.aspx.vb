@@ -622,8 +622,8 @@ Partial Class Inventory_PackingManagementSummary
         If RdoDocs_DdlYear.SelectedValue > -1 And RdoDocs_DdlMonth.SelectedValue > -1 And RdoDocs_DdlDay.SelectedValue > -1 And _
             RdoDues_DdlYear.SelectedValue > -1 And RdoDues_DdlMonth.SelectedValue > -1 And RdoDues_DdlDay.SelectedValue > -1 Then
 
-            Dim StartDueDate As Date = New Date(RdoDocs_DdlYear.SelectedValue, RdoDocs_DdlMonth.SelectedValue, RdoDocs_DdlDay.SelectedValue)
-            Dim EndDueDate As Date = New Date(RdoDues_DdlYear.SelectedValue, RdoDues_DdlMonth.SelectedValue, RdoDues_DdlDay.SelectedValue)
+            Dim StartDueDate As Date = New Date(RdoDocs_DdlYear.SelectedValue, RdoDocs_DdlMonth.SelectedValue, Math.Min(CInt(RdoDocs_DdlDay.SelectedValue), Date.DaysInMonth(RdoDocs_DdlYear.SelectedValue, RdoDocs_DdlMonth.SelectedValue)))
+            Dim EndDueDate As Date = New Date(RdoDues_DdlYear.SelectedValue, RdoDues_DdlMonth.SelectedValue, Math.Min(CInt(RdoDues_DdlDay.SelectedValue), Date.DaysInMonth(RdoDues_DdlYear.SelectedValue, RdoDues_DdlMonth.SelectedValue)))
             SearchDocument(DocumentTypeID, ddlDocumentStatus.SelectedValue, StartDueDate, EndDueDate, selectBatchID, selectBatchShopID)
         End If
 
@@ -744,8 +744,8 @@ Partial Class Inventory_PackingManagementSummary
         If RdoDocs_DdlYear.SelectedValue > -1 And RdoDocs_DdlMonth.SelectedValue > -1 And RdoDocs_DdlDay.SelectedValue > -1 And _
             RdoDues_DdlYear.SelectedValue > -1 And RdoDues_DdlMonth.SelectedValue > -1 And RdoDues_DdlDay.SelectedValue > -1 Then
 
-            Dim StartDueDate As Date = New Date(RdoDocs_DdlYear.SelectedValue, RdoDocs_DdlMonth.SelectedValue, RdoDocs_DdlDay.SelectedValue)
-            Dim EndDueDate As Date = New Date(RdoDues_DdlYear.SelectedValue, RdoDues_DdlMonth.SelectedValue, RdoDues_DdlDay.SelectedValue)
+            Dim StartDueDate As Date = New Date(RdoDocs_DdlYear.SelectedValue, RdoDocs_DdlMonth.SelectedValue, Math.Min(CInt(RdoDocs_DdlDay.SelectedValue), Date.DaysInMonth(RdoDocs_DdlYear.SelectedValue, RdoDocs_DdlMonth.SelectedValue)))
+            Dim EndDueDate As Date = New Date(RdoDues_DdlYear.SelectedValue, RdoDues_DdlMonth.SelectedValue, Math.Min(CInt(RdoDues_DdlDay.SelectedValue), Date.DaysInMonth(RdoDues_DdlYear.SelectedValue, RdoDues_DdlMonth.SelectedValue)))
 
             SearchDocument(DocumentTypeID, ddlDocumentStatus.SelectedValue, StartDueDate, EndDueDate, selectBatchID, selectBatchShopID)
         End If
@@ -771,8 +771,8 @@ Partial Class Inventory_PackingManagementSummary
         If RdoDocs_DdlYear.SelectedValue > -1 And RdoDocs_DdlMonth.SelectedValue > -1 And RdoDocs_DdlDay.SelectedValue > -1 And _
                RdoDues_DdlYear.SelectedValue > -1 And RdoDues_DdlMonth.SelectedValue > -1 And RdoDues_DdlDay.SelectedValue > -1 Then
 
-            Dim StartDueDate As Date = New Date(RdoDocs_DdlYear.SelectedValue, RdoDocs_DdlMonth.SelectedValue, RdoDocs_DdlDay.SelectedValue)
-            Dim EndDueDate As Date = New Date(RdoDues_DdlYear.SelectedValue, RdoDues_DdlMonth.SelectedValue, RdoDues_DdlDay.SelectedValue)
+            Dim StartDueDate As Date = New Date(RdoDocs_DdlYear.SelectedValue, RdoDocs_DdlMonth.SelectedValue, Math.Min(CInt(RdoDocs_DdlDay.SelectedValue), Date.DaysInMonth(RdoDocs_DdlYear.SelectedValue, RdoDocs_DdlMonth.SelectedValue)))
+            Dim EndDueDate As Date = New Date(RdoDues_DdlYear.SelectedValue, RdoDues_DdlMonth.SelectedValue, Math.Min(CInt(RdoDues_DdlDay.SelectedValue), Date.DaysInMonth(RdoDues_DdlYear.SelectedValue, RdoDues_DdlMonth.SelectedValue)))
 
             Dim selectBatchID() As Integer = {}
             Dim selectBatchShopID() As Integer = {}

@@ -85,6 +85,16 @@ Public Class PackingManagementSummaryTests
     End Sub
 
     <Fact>
+    Sub SearchAndSummaries_TakeADayPastTheMonthsEndAsItsLastDay()
+        Dim fromFebruary31() As String = {"RdoDocs_DdlDay=31", "RdoDocs_DdlMonth=2", "RdoDocs_DdlYear=" & (Date.Today.Year - 1)}
+        Dim html As String = Search(fromFebruary31)
+        Assert.Contains("OLD-006", html)
+        Assert.Contains("PK-001", html)
+        Assert.Contains("M001", PostBack(html, "btnShowReport", fromFebruary31.Append("chk=1-1").ToArray()))
+        Assert.Contains("M002", PostBack(html, "btnShowReportSummaryPrefinish", fromFebruary31.Append("chk=1-1").ToArray()))
+    End Sub
+
+    <Fact>
     Sub ShowSummary_SumsEachMaterialUnderGroupAndDeptRows()
         Dim html As String = Summary("btnShowReport", "1-1", "2-1")
         Assert.Contains("value=""1-1"" checked=""checked""", html)
