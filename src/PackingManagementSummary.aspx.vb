@@ -122,7 +122,6 @@ Partial Class Inventory_PackingManagementSummary
 
     Sub SetLanguage()
         Try
-            Dim DefaultLangID As Integer = 0
             Dim LangFileName As String = "Language02.xml"
             Dim LangPath As String = Request.PhysicalApplicationPath
             LangPath += "\Resources\"
@@ -436,8 +435,6 @@ Partial Class Inventory_PackingManagementSummary
 
     Sub SearchDocument(ByVal documentTypeID As Integer, ByVal docStatus As Integer, ByVal startDate As Date, ByVal endDate As Date, ByVal currentSelectBatchID() As Integer, ByVal currentSelectBatchShopID() As Integer)
 
-        Dim resultText As String = ""
-        Dim searchDocumentResult As New List(Of SearchDocumentResult_Data)
         Dim searchDocumentBatchResult As New List(Of SearchDocumentBatchResult_Data)
 
         Dim searchString As String = ""
@@ -456,20 +453,7 @@ Partial Class Inventory_PackingManagementSummary
     Sub DisplaySearchBatchResult(ByVal objData As List(Of SearchDocumentBatchResult_Data), ByVal currentSelectBatchID() As Integer, ByVal currentSelectBachShopID() As Integer)
         Dim i As Integer
 
-        Dim strSQL As String = ""
-        Dim StrTmp As String = ""
-        Dim iNo As Integer = 0
-        Dim i2 As Integer = 0
-        Dim i3 As Integer = 0
-        Dim j1 As Integer = 0
-        Dim j2 As Integer = 0
-        Dim j3 As Integer = 0
-        Dim j4 As Integer = 0
-        Dim j5 As Integer = 0
-        Dim j6 As Integer = 0
-        Dim j As Integer = 0
         Dim j11 As Integer
-        Dim sDueDate As String = ""
         Dim row As Integer = 0
 
         Dim sb As New StringBuilder
@@ -612,13 +596,11 @@ Partial Class Inventory_PackingManagementSummary
 
     Sub DisplaySummaryMaterialUseFromPrefinishMaterial()
         Dim objSummaryPrefinishStandard As New List(Of PrefinishStandardMaterial_Data)
-        Dim resultText As String = ""
 
         Dim selectBatchID() As Integer = {}
         Dim selectBatchShopID() As Integer = {}
         GetSelectBatchIDAndBatchShopIDFromRequestForm(selectBatchID, selectBatchShopID)
 
-        Dim diaryDate(2) As String
         If RdoDocs_DdlYear.SelectedValue > -1 And RdoDocs_DdlMonth.SelectedValue > -1 And RdoDocs_DdlDay.SelectedValue > -1 And _
             RdoDues_DdlYear.SelectedValue > -1 And RdoDues_DdlMonth.SelectedValue > -1 And RdoDues_DdlDay.SelectedValue > -1 Then
 
@@ -739,8 +721,6 @@ Partial Class Inventory_PackingManagementSummary
         GetSelectBatchIDAndBatchShopIDFromRequestForm(selectBatchID, selectBatchShopID)
 
 
-        Dim diaryDate(2) As String
-
         If RdoDocs_DdlYear.SelectedValue > -1 And RdoDocs_DdlMonth.SelectedValue > -1 And RdoDocs_DdlDay.SelectedValue > -1 And _
             RdoDues_DdlYear.SelectedValue > -1 And RdoDues_DdlMonth.SelectedValue > -1 And RdoDues_DdlDay.SelectedValue > -1 Then
 
@@ -767,7 +747,6 @@ Partial Class Inventory_PackingManagementSummary
     End Function
 
     Protected Sub btnSearchBatch_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnSearchBatch.ServerClick
-        Dim diaryDate(2) As String
         If RdoDocs_DdlYear.SelectedValue > -1 And RdoDocs_DdlMonth.SelectedValue > -1 And RdoDocs_DdlDay.SelectedValue > -1 And _
                RdoDues_DdlYear.SelectedValue > -1 And RdoDues_DdlMonth.SelectedValue > -1 And RdoDues_DdlDay.SelectedValue > -1 Then
 

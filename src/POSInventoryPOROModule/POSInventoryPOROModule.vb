@@ -32,9 +32,6 @@ Namespace POSInventoryPOROModule
         Public RequestBatchData As New DocumentBatch_Data
     End Class
 
-    Public Class SearchDocumentResult_Data
-    End Class
-
     Public Class ListInventory_Data
     End Class
 
