@@ -190,7 +190,7 @@ Partial Class Inventory_PackingManagementSummary
                 For i As Integer = 0 To listYear.Count - 1
                     Dim Item As New ListItem
                     Item.Text = listYear.Item(i).Text
-                    Item.Value = CInt(listYear.Item(i).Value)
+                    Item.Value = listYear.Item(i).Value
                     Me.RdoDocs_DdlYear.Items.Add(Item)
                 Next
             Else
@@ -198,7 +198,7 @@ Partial Class Inventory_PackingManagementSummary
                     If selYear = listYear.Item(i).Value Then
                         Dim Item As New ListItem
                         Item.Text = listYear.Item(i).Text
-                        Item.Value = CInt(listYear.Item(i).Value)
+                        Item.Value = listYear.Item(i).Value
                         Me.RdoDocs_DdlYear.Items.Add(Item)
                         Exit For
                     End If
@@ -216,7 +216,7 @@ Partial Class Inventory_PackingManagementSummary
             For i As Integer = 0 To listYear.Count - 1
                 Dim Item As New ListItem
                 Item.Text = listYear.Item(i).Text
-                Item.Value = CInt(listYear.Item(i).Value)
+                Item.Value = listYear.Item(i).Value
                 Me.RdoDues_DdlYear.Items.Add(Item)
             Next
         End If
@@ -232,7 +232,7 @@ Partial Class Inventory_PackingManagementSummary
                 For i As Integer = 0 To listMonth.Count - 1
                     Dim Item As New ListItem
                     Item.Text = listMonth.Item(i).Text
-                    Item.Value = CInt(listMonth.Item(i).Value)
+                    Item.Value = listMonth.Item(i).Value
                     Me.RdoDocs_DdlMonth.Items.Add(Item)
                 Next
             Else
@@ -240,7 +240,7 @@ Partial Class Inventory_PackingManagementSummary
                     If selMonth = listMonth.Item(i).Value Then
                         Dim Item As New ListItem
                         Item.Text = listMonth.Item(i).Text
-                        Item.Value = CInt(listMonth.Item(i).Value)
+                        Item.Value = listMonth.Item(i).Value
                         Me.RdoDocs_DdlMonth.Items.Add(Item)
                         Exit For
                     End If
@@ -259,7 +259,7 @@ Partial Class Inventory_PackingManagementSummary
             For i As Integer = 0 To listDueMonth.Count - 1
                 Dim Item As New ListItem
                 Item.Text = listDueMonth.Item(i).Text
-                Item.Value = CInt(listDueMonth.Item(i).Value)
+                Item.Value = listDueMonth.Item(i).Value
                 Me.RdoDues_DdlMonth.Items.Add(Item)
             Next
         End If
@@ -275,7 +275,7 @@ Partial Class Inventory_PackingManagementSummary
                 For i As Integer = 0 To listDay.Count - 1
                     Dim Item As New ListItem
                     Item.Text = listDay.Item(i).Text
-                    Item.Value = CInt(listDay.Item(i).Value)
+                    Item.Value = listDay.Item(i).Value
                     Me.RdoDocs_DdlDay.Items.Add(Item)
                 Next
             Else
@@ -283,7 +283,7 @@ Partial Class Inventory_PackingManagementSummary
                     If selDay = listDay.Item(i).Value Then
                         Dim Item As New ListItem
                         Item.Text = listDay.Item(i).Text
-                        Item.Value = CInt(listDay.Item(i).Value)
+                        Item.Value = listDay.Item(i).Value
                         Me.RdoDocs_DdlDay.Items.Add(Item)
                         Exit For
                     End If
@@ -302,7 +302,7 @@ Partial Class Inventory_PackingManagementSummary
             For i As Integer = 0 To listDueDay.Count - 1
                 Dim Item As New ListItem
                 Item.Text = listDueDay.Item(i).Text
-                Item.Value = CInt(listDueDay.Item(i).Value)
+                Item.Value = listDueDay.Item(i).Value
                 Me.RdoDues_DdlDay.Items.Add(Item)
             Next
         End If
@@ -379,7 +379,7 @@ Partial Class Inventory_PackingManagementSummary
             For i As Integer = 0 To objdocStatus.Count - 1
                 Dim Item As New ListItem
                 Item.Text = objdocStatus.Item(i).Text
-                Item.Value = CInt(objdocStatus.Item(i).Value)
+                Item.Value = objdocStatus.Item(i).Value
                 ddlDocumentStatus.Items.Add(Item)
             Next
             ddlDocumentStatus.SelectedValue = DocumentBatchStatus.Pause
@@ -610,7 +610,7 @@ Partial Class Inventory_PackingManagementSummary
         End If
 
         Dim result As String = ""
-        If selectBatchID.Length <> 0 = True Then
+        If selectBatchID.Length <> 0 Then
             If objInv.PrefinishDocument_StandardMaterialFromMultipleDocumentBatch(selectBatchID, selectBatchShopID, False, True, False, objSummaryPrefinishStandard, result) = False Then
                 TRMatrixData.Text = result
                 Exit Sub
@@ -643,13 +643,13 @@ Partial Class Inventory_PackingManagementSummary
 
                 strSQL.Append("<tr class=""row0"" >")
                 strSQL.Append("<td style=""text-align:center;"">" & (j + 1) & ".</td>")
-                strSQL.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.MaterialCode.ToString() & "</td>")
+                strSQL.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.MaterialCode & "</td>")
 
                 strSQL.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.MaterialName & "</td>")
 
                 strSQL.Append("<td>" & objSummaryPrefinishStandard(j).StandardDisplayAmount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
 
-                strSQL.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.UnitLargeName.ToString() & "</td>")
+                strSQL.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.UnitLargeName & "</td>")
 
                 strSQL.Append("</tr>")
             Next
