@@ -506,7 +506,7 @@ Partial Class Inventory_PackingManagementSummary
     End Sub
 
     Sub SummaryReport(ByVal requestBatchID() As Integer, ByVal requestBatchShopID() As Integer)
-        Dim strSQL As New StringBuilder
+        Dim sb As New StringBuilder
 
         Dim resultText As String = ""
         Dim j As Integer = 0
@@ -519,59 +519,59 @@ Partial Class Inventory_PackingManagementSummary
         Dim objShopMaterial As New List(Of ListInventory_Data)
         Dim objSummaryMaterialReport As New List(Of SummaryMaterialInDocumentMatrixForm_Data)
 
-        strSQL.Append("<table class=""adminlist"" cellspacing=""1"">")
+        sb.Append("<table class=""adminlist"" cellspacing=""1"">")
 
         '' ส่วนหัว ''
-        strSQL.Append("<thead>")
-        strSQL.Append("<tr>")
-        strSQL.Append("<th nowrap=""nowrap"" " & "style=""width: 5%; height: 25px;""" & ">#</th>")
-        strSQL.Append("<th nowrap=""nowrap"" style=""width: 15%;"">" & lh6.Text & "</th>")
-        strSQL.Append("<th nowrap=""nowrap"">" & lh7.Text & "</th>")
-        strSQL.Append("<th nowrap=""nowrap"" style=""width: 10%;"">" & lh9.Text & "</th>")
-        strSQL.Append("<th nowrap=""nowrap"" style=""width: 15%;"">" & lh8.Text & "</th>")
-        strSQL.Append("</tr>")
-        strSQL.Append("</thead>")
-        strSQL.Append("<tbody>")
+        sb.Append("<thead>")
+        sb.Append("<tr>")
+        sb.Append("<th nowrap=""nowrap"" " & "style=""width: 5%; height: 25px;""" & ">#</th>")
+        sb.Append("<th nowrap=""nowrap"" style=""width: 15%;"">" & lh6.Text & "</th>")
+        sb.Append("<th nowrap=""nowrap"">" & lh7.Text & "</th>")
+        sb.Append("<th nowrap=""nowrap"" style=""width: 10%;"">" & lh9.Text & "</th>")
+        sb.Append("<th nowrap=""nowrap"" style=""width: 15%;"">" & lh8.Text & "</th>")
+        sb.Append("</tr>")
+        sb.Append("</thead>")
+        sb.Append("<tbody>")
         If objInv.SummaryMaterialReport_PrepareFromSelectRequestPrepareBatchReportMatrixForm(requestBatchID, requestBatchShopID, objShopMaterial, objSummaryMaterialReport, resultText) Then
             If objSummaryMaterialReport.Count > 0 Then
                 For j = 0 To objSummaryMaterialReport.Count - 1
 
                     If PreMatGroup <> objSummaryMaterialReport(j).MaterialGroupID Then
-                        strSQL.Append("<tr class=""row0"" >")
-                        strSQL.Append("<td style=""text-align:center;""></td>")
-                        strSQL.Append("<td colspan=""4""><b>" & "Group : " & objSummaryMaterialReport(j).MaterialGroupName & "</b></td>")
-                        strSQL.Append("</tr>")
+                        sb.Append("<tr class=""row0"" >")
+                        sb.Append("<td style=""text-align:center;""></td>")
+                        sb.Append("<td colspan=""4""><b>" & "Group : " & objSummaryMaterialReport(j).MaterialGroupName & "</b></td>")
+                        sb.Append("</tr>")
                         iDeptCnt = 0
                     End If
 
                     If PreMatDept <> objSummaryMaterialReport(j).MaterialDeptID Then
-                        strSQL.Append("<tr class=""row0"" >")
-                        strSQL.Append("<td style=""text-align:center;""></td>")
-                        strSQL.Append("<td colspan=""4""><b>" & "Dept : " & objSummaryMaterialReport(j).MaterialDeptName & "</b></td>")
-                        strSQL.Append("</tr>")
+                        sb.Append("<tr class=""row0"" >")
+                        sb.Append("<td style=""text-align:center;""></td>")
+                        sb.Append("<td colspan=""4""><b>" & "Dept : " & objSummaryMaterialReport(j).MaterialDeptName & "</b></td>")
+                        sb.Append("</tr>")
                         iDeptCnt = 0
                     End If
 
                     If row = 0 Then
-                        strSQL.Append("<tr class=""row1"" >")
+                        sb.Append("<tr class=""row1"" >")
 
                         row = 1
                     Else
-                        strSQL.Append("<tr class=""row0"" >")
+                        sb.Append("<tr class=""row0"" >")
                         row = 0
                     End If
 
 
-                    strSQL.Append("<td style=""text-align:center;"">" & (iDeptCnt + 1) & ".</td>")
-                    strSQL.Append("<td>" & objSummaryMaterialReport(j).MaterialDisplayData.MaterialData.MaterialCode & "</td>")
+                    sb.Append("<td style=""text-align:center;"">" & (iDeptCnt + 1) & ".</td>")
+                    sb.Append("<td>" & objSummaryMaterialReport(j).MaterialDisplayData.MaterialData.MaterialCode & "</td>")
 
-                    strSQL.Append("<td>" & objSummaryMaterialReport(j).MaterialDisplayData.MaterialData.MaterialName & "</td>")
+                    sb.Append("<td>" & objSummaryMaterialReport(j).MaterialDisplayData.MaterialData.MaterialName & "</td>")
 
-                    strSQL.Append("<td>" & objSummaryMaterialReport(j).MaterialDisplayData.TotalDisplayAmount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
+                    sb.Append("<td>" & objSummaryMaterialReport(j).MaterialDisplayData.TotalDisplayAmount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
 
-                    strSQL.Append("<td>" & objSummaryMaterialReport(j).MaterialDisplayData.MaterialData.UnitLargeName & "</td>")
+                    sb.Append("<td>" & objSummaryMaterialReport(j).MaterialDisplayData.MaterialData.UnitLargeName & "</td>")
 
-                    strSQL.Append("</tr>")
+                    sb.Append("</tr>")
                     PreMatGroup = objSummaryMaterialReport(j).MaterialGroupID
                     PreMatDept = objSummaryMaterialReport(j).MaterialDeptID
 
@@ -580,18 +580,18 @@ Partial Class Inventory_PackingManagementSummary
             End If
         End If
 
-        strSQL.Append("</tbody>")
-        strSQL.Append("<tfoot>")
-        strSQL.Append("<tr style=""height:25px;"">")
-        strSQL.Append("<td colspan=""5"">")
-        strSQL.Append("<div class=""pagination"">")
-        strSQL.Append("</div>")
-        strSQL.Append("</td>")
-        strSQL.Append("</tr>")
-        strSQL.Append("</tfoot>")
-        strSQL.Append("</table>")
+        sb.Append("</tbody>")
+        sb.Append("<tfoot>")
+        sb.Append("<tr style=""height:25px;"">")
+        sb.Append("<td colspan=""5"">")
+        sb.Append("<div class=""pagination"">")
+        sb.Append("</div>")
+        sb.Append("</td>")
+        sb.Append("</tr>")
+        sb.Append("</tfoot>")
+        sb.Append("</table>")
 
-        TRMatrixData.Text = strSQL.ToString
+        TRMatrixData.Text = sb.ToString
     End Sub
 
     Sub DisplaySummaryMaterialUseFromPrefinishMaterial()
@@ -617,56 +617,56 @@ Partial Class Inventory_PackingManagementSummary
             End If
         End If
 
-        Dim strSQL As New StringBuilder()
+        Dim sb As New StringBuilder()
 
         Dim j As Integer = 0
         Dim PreMatGroup As Integer = 0
         Dim PreMatDept As Integer = 0
         Dim row As Integer = 0
 
-        strSQL.Append("<table class=""adminlist"" cellspacing=""1"">")
+        sb.Append("<table class=""adminlist"" cellspacing=""1"">")
 
         '' ส่วนหัว ''
-        strSQL.Append("<thead>")
-        strSQL.Append("<tr>")
-        strSQL.Append("<th nowrap=""nowrap"" " & "style=""width: 5%; height: 25px;""" & ">#</th>")
-        strSQL.Append("<th nowrap=""nowrap"" style=""width: 15%;"">" & lh6.Text & "</th>")
-        strSQL.Append("<th nowrap=""nowrap"">" & lh7.Text & "</th>")
-        strSQL.Append("<th nowrap=""nowrap"" style=""width: 10%;"">" & lh9.Text & "</th>")
-        strSQL.Append("<th nowrap=""nowrap"" style=""width: 15%;"">" & lh8.Text & "</th>")
-        strSQL.Append("</tr>")
-        strSQL.Append("</thead>")
-        strSQL.Append("<tbody>")
+        sb.Append("<thead>")
+        sb.Append("<tr>")
+        sb.Append("<th nowrap=""nowrap"" " & "style=""width: 5%; height: 25px;""" & ">#</th>")
+        sb.Append("<th nowrap=""nowrap"" style=""width: 15%;"">" & lh6.Text & "</th>")
+        sb.Append("<th nowrap=""nowrap"">" & lh7.Text & "</th>")
+        sb.Append("<th nowrap=""nowrap"" style=""width: 10%;"">" & lh9.Text & "</th>")
+        sb.Append("<th nowrap=""nowrap"" style=""width: 15%;"">" & lh8.Text & "</th>")
+        sb.Append("</tr>")
+        sb.Append("</thead>")
+        sb.Append("<tbody>")
         If objSummaryPrefinishStandard.Count > 0 Then
             For j = 0 To objSummaryPrefinishStandard.Count - 1
 
 
-                strSQL.Append("<tr class=""row0"" >")
-                strSQL.Append("<td style=""text-align:center;"">" & (j + 1) & ".</td>")
-                strSQL.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.MaterialCode & "</td>")
+                sb.Append("<tr class=""row0"" >")
+                sb.Append("<td style=""text-align:center;"">" & (j + 1) & ".</td>")
+                sb.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.MaterialCode & "</td>")
 
-                strSQL.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.MaterialName & "</td>")
+                sb.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.MaterialName & "</td>")
 
-                strSQL.Append("<td>" & objSummaryPrefinishStandard(j).StandardDisplayAmount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
+                sb.Append("<td>" & objSummaryPrefinishStandard(j).StandardDisplayAmount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
 
-                strSQL.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.UnitLargeName & "</td>")
+                sb.Append("<td>" & objSummaryPrefinishStandard(j).MaterialData.UnitLargeName & "</td>")
 
-                strSQL.Append("</tr>")
+                sb.Append("</tr>")
             Next
         End If
 
-        strSQL.Append("</tbody>")
-        strSQL.Append("<tfoot>")
-        strSQL.Append("<tr style=""height:25px;"">")
-        strSQL.Append("<td colspan=""5"">")
-        strSQL.Append("<div class=""pagination"">")
-        strSQL.Append("</div>")
-        strSQL.Append("</td>")
-        strSQL.Append("</tr>")
-        strSQL.Append("</tfoot>")
-        strSQL.Append("</table>")
+        sb.Append("</tbody>")
+        sb.Append("<tfoot>")
+        sb.Append("<tr style=""height:25px;"">")
+        sb.Append("<td colspan=""5"">")
+        sb.Append("<div class=""pagination"">")
+        sb.Append("</div>")
+        sb.Append("</td>")
+        sb.Append("</tr>")
+        sb.Append("</tfoot>")
+        sb.Append("</table>")
 
-        TRMatrixData.Text = strSQL.ToString
+        TRMatrixData.Text = sb.ToString
     End Sub
 
     Private Sub GetSelectBatchIDAndBatchShopIDFromRequestForm(ByRef selectBatchID() As Integer, ByRef selectBatchShopID() As Integer)
