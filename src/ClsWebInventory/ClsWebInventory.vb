@@ -1,6 +1,7 @@
 Imports System.Data
 Imports System.Globalization
 Imports MySql.Data.MySqlClient
+Imports POSInventoryPOROModule
 Imports POSMySQL.POSControl
 Imports pRoMiSeLanguage
 
@@ -85,13 +86,13 @@ Namespace ClsWebInventory
 
     Public Class Documents
 
-        ' -1 (all) and the batch statuses Save 1, WaitingStoreItem 2, Pause 3, Approve 4 and Void 99.
+        ' -1 (all) and the batch statuses that a search can choose.
         Public Shared Function Status(ByVal langID As Integer) As List(Of ListItem_Data)
             Dim statusNames() As String = {"All", "Save", "Waiting store item", "Pause", "Approve", "Void"}
             If langID = 1 Then
                 statusNames = {"ทั้งหมด", "บันทึก", "รอสินค้าจากคลัง", "พักไว้", "อนุมัติ", "ยกเลิก"}
             End If
-            Dim statusIDs() As Integer = {-1, 1, 2, 3, 4, 99}
+            Dim statusIDs() As Integer = {-1, DocumentBatchStatus.Save, DocumentBatchStatus.WaitingStoreItem, DocumentBatchStatus.Pause, DocumentBatchStatus.Approve, DocumentBatchStatus.Void}
             Dim listStatus As New List(Of ListItem_Data)
             For i As Integer = 0 To statusIDs.Length - 1
                 listStatus.Add(New ListItem_Data With {.Text = statusNames(i), .Value = statusIDs(i)})
